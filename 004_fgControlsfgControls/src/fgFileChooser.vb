@@ -76,6 +76,7 @@ Public Class fgFileChooser
         InitializeComponent()
         lv.View = View.Details
         Me.MultiSelect = True
+        Me.GridLines = True
         strFilter = "*.*"
 
         Dim CT As New _ColumnType
