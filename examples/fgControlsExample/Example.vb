@@ -38,11 +38,7 @@ Module Example
         Console.WriteLine(Info.Text.Replace(vbNewLine, "; "))
     End Sub
 
-    Sub Calendar_ValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Calendar.ValueChanged
-        Show("calendar event: " & sender(1))
-    End Sub
-
-    Sub Calendar_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Calendar.GotFocus
+    Sub Calendar_Event(ByVal sender As Object, ByVal e As EventArgs) Handles Calendar.ValueChanged, Calendar.GotFocus
         Show("calendar event: " & sender(1))
     End Sub
 End Module

@@ -36,9 +36,9 @@ Public Class ChooserTests
                       extendedStyle = SendMessage(lv.Handle, New IntPtr(&H1037), IntPtr.Zero, IntPtr.Zero)
                       style = GetWindowLong(lv.Handle, -16)
                       headers = String.Join(",", lv.Columns.Cast(Of ColumnHeader)().Select(Function(c) c.Text))
-                      Raise(lv, 0)
+                      Ui.Raise(lv, "OnColumnClick", New ColumnClickEventArgs(0))
                       firstByName = lv.Items(0).Text
-                      Raise(lv, 1)
+                      Ui.Raise(lv, "OnColumnClick", New ColumnClickEventArgs(1))
                       firstBySize = lv.Items(0).Text
                       lv.Items(0).Selected = True
                       lv.Items(2).Selected = True
@@ -69,7 +69,7 @@ Public Class ChooserTests
                       lv.Items.Add(New ListViewItem(New String() {"B", "10 KB", New Date(2019, 12, 31).ToString()}))
                       lv.Items.Add(New ListViewItem(New String() {"a", "100 KB", New Date(2021, 1, 2).ToString()}))
                       For Each column As Integer In New Integer() {1, 1, 2, 2}
-                          Raise(lv, column)
+                          Ui.Raise(lv, "OnColumnClick", New ColumnClickEventArgs(column))
                           firsts &= lv.Items(0).Text
                       Next
                       Ui.Click(f, "Cancel")
@@ -77,11 +77,6 @@ Public Class ChooserTests
         Assert.False(chooser.ShowDialog(path))
         ' Sizes and dates compare as values, first descending, then ascending.
         Assert.Equal("abaB", firsts)
-    End Sub
-
-    Private Shared Sub Raise(ByVal lv As ListView, ByVal column As Integer)
-        GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-            .Invoke(lv, New Object() {New ColumnClickEventArgs(column)})
     End Sub
 
     Private Declare Function SendMessage Lib "coredll" (ByVal hwnd As IntPtr, ByVal msg As IntPtr, ByVal wparam As IntPtr, ByVal lparam As IntPtr) As Integer

@@ -37,7 +37,7 @@ Public Class ControlTests
         fg.OnlyDecimal = True
         fg.Decimals = 3
         box.Text = "2" & Separator & "71828"
-        GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, New Object() {EventArgs.Empty})
+        Ui.Raise(box, "OnValidated", EventArgs.Empty)
         Assert.Equal(2.718.ToString("F3"), box.Text)
     End Sub
 

@@ -21,12 +21,16 @@ Public Module Ui
     End Sub
 
     Public Sub Type(ByVal box As TextBox, ByVal keys As String)
-        Dim raise = GetType(TextBox).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         For Each c As Char In keys
             Dim e As New KeyPressEventArgs(c)
-            raise.Invoke(box, New Object() {e})
+            Raise(box, "OnKeyPress", e)
             If Not e.Handled Then box.SelectedText = c
         Next
+    End Sub
+
+    ' Raises a control's event as Windows Forms does, through its protected On<Event> method.
+    Public Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(target, New Object() {e})
     End Sub
 
     Public Function Folder(ByVal ParamArray files As String()) As String
