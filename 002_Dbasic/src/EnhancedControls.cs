@@ -40,7 +40,6 @@ namespace Dbasic.EnhancedControls
 
 		public void AddRunTimeEvent(object target, string name, string eventName, string subName)
 		{
-			htShemotAzamim[target] = name;
 			EventInfo info = target.GetType().GetEvent(eventName, BindingFlags.Public | BindingFlags.Instance | BindingFlags.IgnoreCase);
 			if (info != null)
 				info.AddEventHandler(target, new EventHandler((sender, e) => RunSub(subName)));
