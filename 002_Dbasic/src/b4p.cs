@@ -426,6 +426,7 @@ htControls["__main_sms"] = __main_sms;
 CEnhancedObject.htShemotAzamim[__main_sms] = "__main_sms";
 
 }
+__main_sms.Send();
 __main_textbox4.Text = "Aprilová zpráva na číslo " + __main_textbox2.Text + " byla odeslána. Cena zprávy je 20,- Kč.";
 return "";
 }

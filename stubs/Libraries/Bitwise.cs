@@ -21,9 +21,12 @@ namespace Bitwise
 			return Convert.ToInt32(hex, 16);
 		}
 
+		// The text of up to count bytes from start, ending at the buffer's end or at its first zero byte.
 		public string BytesToString(byte[] data, int start, int count)
 		{
-			return Encoding.UTF8.GetString(data, start, count);
+			count = Math.Min(count, data.Length - start);
+			int end = Array.IndexOf(data, (byte)0, start, count);
+			return Encoding.UTF8.GetString(data, start, end < 0 ? count : end - start);
 		}
 	}
 }
