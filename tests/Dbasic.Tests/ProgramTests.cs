@@ -29,7 +29,8 @@ namespace Dbasic.Tests
 			});
 			thread.SetApartmentState(ApartmentState.STA);
 			thread.Start();
-			while (App.shownForm == null || !App.shownForm.IsHandleCreated || !App.shownForm.Visible) Thread.Sleep(50);
+			while (App.shownForm == null || !App.shownForm.IsHandleCreated || !App.shownForm.Visible)
+				if (!thread.IsAlive) throw new Exception("The program ended at its start: " + StartMessage); else Thread.Sleep(50);
 		}
 
 		public static string Text(Control c)
