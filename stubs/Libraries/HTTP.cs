@@ -1,5 +1,6 @@
 // Stand-in for the outside HTTP library, handing on to System.Net. The body written to GetStream() and the
-// headers added after it are kept until GetResponse() sends the request. Mono's requests honour the
+// headers added after it are kept until GetResponse() sends the request; the answer is read whole and its
+// connection let go at once, as the program leaves some answers unclosed. Mono's requests honour the
 // http_proxy variable, which points them at the gateway stand-in.
 using System.IO;
 using System.Net;
@@ -50,8 +51,20 @@ namespace HTTP
 			request.ContentLength = data.Length;
 			using (Stream stream = request.GetRequestStream())
 				stream.Write(data, 0, data.Length);
-			return request.GetResponse();
+			using (System.Net.WebResponse response = request.GetResponse())
+			{
+				Answer answer = new Answer { Headers = response.Headers.ToString() };
+				response.GetResponseStream().CopyTo(answer.Body);
+				answer.Body.Position = 0;
+				return answer;
+			}
 		}
+	}
+
+	class Answer
+	{
+		public string Headers;
+		public readonly MemoryStream Body = new MemoryStream();
 	}
 
 	public class WebResponse
@@ -61,17 +74,17 @@ namespace HTTP
 		// The answer's headers as text, one "Name: value" a line.
 		public string Headers
 		{
-			get { return ((System.Net.WebResponse)Value).Headers.ToString(); }
+			get { return ((Answer)Value).Headers; }
 		}
 
 		public Stream GetStream()
 		{
-			return ((System.Net.WebResponse)Value).GetResponseStream();
+			return ((Answer)Value).Body;
 		}
 
 		public void Close()
 		{
-			((System.Net.WebResponse)Value).Close();
+			((Answer)Value).Body.Close();
 		}
 	}
 }
