@@ -159,6 +159,34 @@ namespace Dbasic.Tests
 		}
 
 		[Fact]
+		public void OrientationTurnsTheScreenToLandscapeAndBack()
+		{
+			using (var p = new Program())
+			{
+				// The start lays Form1 out for the screen it finds: portrait or landscape.
+				for (int i = 0; i < 2; i++)
+				{
+					bool portrait = p.Field<string>("var__main_orientation") == "P";
+					p.Run("__main_btn1_click");
+					Assert.Equal(portrait ? Microsoft.WindowsCE.Forms.ScreenOrientation.Angle270 : Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0,
+						Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation);
+					Assert.Equal(portrait ? "L" : "P", p.Field<string>("var__main_orientation"));
+					Assert.Equal(portrait ? "orientace" : "P/L", p.Do(() => p.Get<Control>("__main_btn1").Text));
+				}
+			}
+		}
+
+		[Fact]
+		public void AboutShowsForm6()
+		{
+			using (var p = new Program())
+			{
+				p.Run("__main_btn13_click");
+				Assert.Same(p.Get<CEnhancedForm>("__main_form6"), p.App.shownForm);
+			}
+		}
+
+		[Fact]
 		public void TheSoftKeyboardFollowsTheSmsTextsFocus()
 		{
 			using (var p = new Program())

@@ -5,6 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Reflection;
 using System.Windows.Forms;
 using Dbasic.EnhancedControls;
 using Xunit;
@@ -153,6 +154,28 @@ namespace Dbasic.Tests
 				Assert.Contains("přijata", Send(p, 3, "603222333", "Pozdeji"));
 				Assert.Contains("src=603000111&usr=sluzba&psw=heslo2&vus=&vpw=&cfm=" + p.Field<string>("var__main_casodes") + "&", GatewayRun.LastSent());
 				Assert.EndsWith("&typ=1", GatewayRun.LastSent());
+			}
+		}
+
+		[Fact]
+		public void HardKeysMoveTheCursorAndEnterSends()
+		{
+			using (var p = new Program())
+			{
+				var form1 = p.Get<CEnhancedForm>("__main_form1");
+				var text = p.Get<TextBox>("__main_textbox3");
+				Func<Keys, int> press = key => p.Do(() =>
+				{
+					typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form1, new object[] { new KeyEventArgs(key) });
+					return text.SelectionStart;
+				});
+				p.Do(() => { text.Text = "ahoj"; text.SelectionStart = 2; return ""; });
+				Assert.Equal(1, press(Keys.Left));
+				Assert.Equal(2, press(Keys.Right));
+				Send(p, 0, "", "Klavesa");
+				p.Do(() => p.Get<TextBox>("__main_textbox2").Text = "603444555");
+				press(Keys.Enter);
+				Assert.EndsWith("&dst=603444555&msg=Klavesa&typ=0", GatewayRun.LastSent());
 			}
 		}
 
