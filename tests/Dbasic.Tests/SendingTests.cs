@@ -46,9 +46,10 @@ namespace Dbasic.Tests
 			before = GatewayRun.LastSent();
 		}
 
-		static string Send(Program p, int type, string recipient, string text)
+		// The account settings and a message of the given type, as a user types them on Form1.
+		static void Fill(Program p, int type, string recipient, string text)
 		{
-			return p.Do(() =>
+			p.Do(() =>
 			{
 				p.Get<TextBox>("__main_textbox5").Text = "603000111";
 				p.Get<TextBox>("__main_textbox7").Text = "jan";
@@ -59,9 +60,15 @@ namespace Dbasic.Tests
 				if (type == 2) p.Get<TextBox>("__main_textbox12").Text = "Pepa";
 				p.Get<TextBox>("__main_textbox2").Text = recipient;
 				p.Get<TextBox>("__main_textbox3").Text = text;
-				p.Run("__main_poslat_click");
-				return p.Get<TextBox>("__main_textbox4").Text;
+				return "";
 			});
+		}
+
+		static string Send(Program p, int type, string recipient, string text)
+		{
+			Fill(p, type, recipient, text);
+			p.Run("__main_poslat_click");
+			return p.Do(() => p.Get<TextBox>("__main_textbox4").Text);
 		}
 
 		static bool Bit(byte[] picture, int y, int x)
@@ -172,8 +179,7 @@ namespace Dbasic.Tests
 				p.Do(() => { text.Text = "ahoj"; text.SelectionStart = 2; return ""; });
 				Assert.Equal(1, press(Keys.Left));
 				Assert.Equal(2, press(Keys.Right));
-				Send(p, 0, "", "Klavesa");
-				p.Do(() => p.Get<TextBox>("__main_textbox2").Text = "603444555");
+				Fill(p, 0, "603444555", "Klavesa");
 				press(Keys.Enter);
 				Assert.EndsWith("&dst=603444555&msg=Klavesa&typ=0", GatewayRun.LastSent());
 			}
