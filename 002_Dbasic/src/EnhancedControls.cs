@@ -81,6 +81,9 @@ namespace Dbasic.EnhancedControls
 			this.program = program;
 			StartPosition = FormStartPosition.Manual;
 			Bounds = Screen.PrimaryScreen.WorkingArea;
+			// The program counts in the phone's 96-dpi units; autoScale takes them to this screen's dpi.
+			if (b4p.autoScale)
+				using (Graphics screen = CreateGraphics()) { b4p.fixX = screen.DpiX / 96; b4p.fixY = screen.DpiY / 96; }
 			BackgroundImage = new Bitmap(Width, Height);
 			graphics = Graphics.FromImage(BackgroundImage);
 		}
@@ -105,6 +108,14 @@ namespace Dbasic.EnhancedControls
 		{
 			if (eventName == "close") closeSub = subName;
 			else program.CEnhancedObject.AddRunTimeEvent(this, name, eventName, subName);
+		}
+
+		// Each control comes at its design place and size; the screen's scale puts it on the screen's pixels, once.
+		protected override void OnControlAdded(ControlEventArgs e)
+		{
+			Control c = e.Control;
+			c.Bounds = new Rectangle((int)(c.Left * b4p.fixX), (int)(c.Top * b4p.fixY), (int)(c.Width * b4p.fixX), (int)(c.Height * b4p.fixY));
+			base.OnControlAdded(e);
 		}
 
 		protected override void OnFormClosing(FormClosingEventArgs e)

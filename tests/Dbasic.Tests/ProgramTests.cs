@@ -1,4 +1,6 @@
 using System;
+using System.Drawing;
+using System.Linq;
 using System.Reflection;
 using System.Runtime.Serialization;
 using System.Threading;
@@ -173,6 +175,46 @@ namespace Dbasic.Tests
 					Assert.Equal(portrait ? "L" : "P", p.Field<string>("var__main_orientation"));
 					Assert.Equal(portrait ? "orientace" : "P/L", p.Do(() => p.Get<Control>("__main_btn1").Text));
 				}
+			}
+		}
+
+		// Form1's place and its controls' places, as the user sees them.
+		static string Layout(Program p)
+		{
+			return p.Do(() =>
+			{
+				var form1 = p.Get<CEnhancedForm>("__main_form1");
+				return form1.Bounds + string.Concat(form1.Controls.Cast<Control>().Select(c => " " + c.Text + c.Bounds));
+			});
+		}
+
+		[Fact]
+		public void Form1FillsThePhonesScreenAndStaysSoAfterTheSettingsAndTurningTwice()
+		{
+			using (var p = new Program())
+			{
+				string start = Layout(p);
+				p.Do(() =>
+				{
+					var form1 = p.Get<CEnhancedForm>("__main_form1");
+					Assert.Equal(Screen.PrimaryScreen.WorkingArea, form1.Bounds);
+					foreach (var button in form1.Controls.OfType<fgButtons.fgButtons.fgGradientButtons>())
+						Assert.True(form1.ClientRectangle.Contains(button.Left + button.Width / 2, button.Top + button.Height / 2), button.Text + button.Bounds);
+					return "";
+				});
+				p.Run("__main_btn2_click");
+				p.Do(() =>
+				{
+					foreach (Label label in p.Get<CEnhancedForm>("__main_form2").Controls.OfType<Label>())
+						using (Graphics g = label.CreateGraphics())
+							Assert.True(g.MeasureString(label.Text, label.Font).Width <= label.Width, label.Text + label.Bounds);
+					return "";
+				});
+				p.Run("__main_btn11_click");
+				Assert.Equal(start, Layout(p));
+				p.Run("__main_btn1_click");
+				p.Run("__main_btn1_click");
+				Assert.Equal(start, Layout(p));
 			}
 		}
 

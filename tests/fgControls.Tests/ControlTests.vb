@@ -98,12 +98,15 @@ Public Class ControlTests
         Dim other As New Form With {.ClientSize = New Drawing.Size(200, 100)}
         other.Controls.Add(New Button With {.Left = 40, .Width = 60})
         Dim qvga As New fgChangeToQVGA(other)
-        ' The screen here counts 96 dpi: the VGA layout keeps its size, the QVGA one (192 dpi) halves.
+        ' The VGA layout counts 96 dpi, the QVGA one 192 dpi: each is scaled by the screen's dpi over its own.
+        Dim dpi As Single = form.CurrentAutoScaleDimensions.Width
         Assert.Equal(AutoScaleMode.Dpi, form.AutoScaleMode)
-        Assert.Equal(New Drawing.Rectangle(40, 0, 60, 23), form.Controls(0).Bounds)
+        Assert.Equal(CInt(40 * dpi / 96), form.Controls(0).Left)
+        Assert.Equal(CInt(60 * dpi / 96), form.Controls(0).Width)
         Assert.Equal(AutoScaleMode.Dpi, other.AutoScaleMode)
-        Assert.Equal(20, other.Controls(0).Left)
-        Assert.Equal(30, other.Controls(0).Width)
+        Assert.Equal(New Drawing.SizeF(192, 192), other.AutoScaleDimensions)
+        Assert.Equal(CInt(40 * dpi / 192), other.Controls(0).Left)
+        Assert.Equal(CInt(60 * dpi / 192), other.Controls(0).Width)
     End Sub
 
     <Fact>
