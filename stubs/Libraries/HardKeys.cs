@@ -1,22 +1,35 @@
-// Stand-ins for the phone's hardware libraries. HardKeys raises HardKeyPressed for the form's Enter, Left and
-// Right keys (each caught where its flag is true) and keeps the key in KeyPressed; Hardware.ShowTodayScreen
-// stands for the phone's home screen by minimizing the program's forms.
+// Stand-ins for the phone's hardware libraries. HardKeys takes the Enter, Left and Right keys (each where its flag
+// is true) while the form has the keyboard, before any of its controls sees them, as the phone's hard keys are
+// taken; it keeps the key in KeyPressed and raises HardKeyPressed. Hardware.ShowTodayScreen stands for the phone's
+// home screen by minimizing the program's forms.
 using System;
 using System.Linq;
 using System.Windows.Forms;
 
-public class HardKeys
+public class HardKeys : IMessageFilter
 {
+	const int WM_KEYDOWN = 0x100;
+	readonly Form form;
+	readonly bool enter, left, right;
+
 	public HardKeys(Form form, bool enter, bool left, bool right)
 	{
-		form.KeyPreview = true;
-		form.KeyDown += (sender, e) =>
-		{
-			if (!(e.KeyCode == Keys.Enter && enter || e.KeyCode == Keys.Left && left || e.KeyCode == Keys.Right && right)) return;
-			e.SuppressKeyPress = true;
-			KeyPressed = (int)e.KeyCode;
-			HardKeyPressed?.Invoke(this, EventArgs.Empty);
-		};
+		this.form = form;
+		this.enter = enter;
+		this.left = left;
+		this.right = right;
+		Application.AddMessageFilter(this);
+	}
+
+	public bool PreFilterMessage(ref Message m)
+	{
+		Keys key = (Keys)(int)m.WParam & Keys.KeyCode;
+		if (m.Msg != WM_KEYDOWN || !(key == Keys.Enter && enter || key == Keys.Left && left || key == Keys.Right && right)) return false;
+		Control target = Control.FromHandle(m.HWnd);
+		if (target == null || target.FindForm() != form) return false;
+		KeyPressed = (int)key;
+		HardKeyPressed?.Invoke(this, EventArgs.Empty);
+		return true;
 	}
 
 	public event EventHandler HardKeyPressed;

@@ -164,24 +164,38 @@ namespace Dbasic.Tests
 			}
 		}
 
+		// Presses keys on the X display, as the user does.
+		static void Xdotool(string arguments)
+		{
+			Process.Start("xdotool", arguments).WaitForExit();
+		}
+
+		// What read gives once done holds of it, or after five seconds.
+		static T Until<T>(Func<T> read, Func<T, bool> done)
+		{
+			T value = read();
+			for (int i = 0; i < 100 && !done(value); i++) { System.Threading.Thread.Sleep(50); value = read(); }
+			return value;
+		}
+
 		[Fact]
-		public void HardKeysMoveTheCursorAndEnterSends()
+		public void HardKeysMoveTheCursorAndEnterSendsTheTextAsTyped()
 		{
 			using (var p = new Program())
 			{
-				var form1 = p.Get<CEnhancedForm>("__main_form1");
 				var text = p.Get<TextBox>("__main_textbox3");
-				Func<Keys, int> press = key => p.Do(() =>
-				{
-					typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form1, new object[] { new KeyEventArgs(key) });
-					return text.SelectionStart;
-				});
-				p.Do(() => { text.Text = "ahoj"; text.SelectionStart = 2; return ""; });
-				Assert.Equal(1, press(Keys.Left));
-				Assert.Equal(2, press(Keys.Right));
-				Fill(p, 0, "603444555", "Klavesa");
-				press(Keys.Enter);
-				Assert.EndsWith("&dst=603444555&msg=Klavesa&typ=0", GatewayRun.LastSent());
+				Fill(p, 0, "603444555", "");
+				Point at = p.Do(() => text.PointToScreen(new Point(5, 5)));
+				Xdotool("mousemove " + at.X + " " + at.Y + " click 1 type Klavesa");
+				Assert.Equal("Klavesa", Until(() => p.Do(() => text.Text), typed => typed == "Klavesa"));
+				Xdotool("key Return");
+				Assert.EndsWith("&dst=603444555&msg=Klavesa&typ=0", Until(GatewayRun.LastSent, sent => sent != before));
+				Xdotool("key Left");
+				Assert.Equal(6, Until(() => p.Do(() => text.SelectionStart), caret => caret != 7));
+				Xdotool("key Right");
+				Assert.Equal(7, Until(() => p.Do(() => text.SelectionStart), caret => caret != 6));
+				Xdotool("type X");
+				Assert.Equal("KlavesaX", Until(() => p.Do(() => text.Text), typed => typed.Contains("X")));
 			}
 		}
 
