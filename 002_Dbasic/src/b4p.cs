@@ -445,7 +445,7 @@ break;
 {
 if(htControls["__main_request"] != null)
 CEnhancedObject.htShemotAzamim.Remove(htControls["__main_request"]);
-__main_request = new HTTP.WebRequest("http://sms-gateway.example/gateway/main.php");
+__main_request = new HTTP.WebRequest("https://sms-gateway.example/gateway/main.php");
 htControls["__main_request"] = __main_request;
 CEnhancedObject.htShemotAzamim[__main_request] = "__main_request";
 
@@ -1644,7 +1644,7 @@ System.Threading.Thread.Sleep(100);
 {
 if(htControls["__main_request"] != null)
 CEnhancedObject.htShemotAzamim.Remove(htControls["__main_request"]);
-__main_request = new HTTP.WebRequest("http://sms-gateway.example/gateway/main.php");
+__main_request = new HTTP.WebRequest("https://sms-gateway.example/gateway/main.php");
 htControls["__main_request"] = __main_request;
 CEnhancedObject.htShemotAzamim[__main_request] = "__main_request";
 

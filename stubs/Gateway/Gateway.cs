@@ -1,12 +1,17 @@
-// Stand-in for the SMS gateway server that the program posts to (http://sms-gateway.example/gateway/main.php),
+// Stand-in for the SMS gateway server that the program posts to (https://sms-gateway.example/gateway/main.php),
 // which can't be had here. It listens on 127.0.0.1 only; the program reaches it through the http_proxy setting,
-// so it takes the request line in proxy form too. Usage: Gateway.exe [port] [file of accepted messages].
+// so it takes the proxy's CONNECT and then speaks TLS with the certificate that setup makes and has Mono trust
+// (gateway.pfx beside Gateway.exe); it takes messages over TLS alone. Usage: Gateway.exe [port] [file of accepted
+// messages].
 // Each accepted message is added to the file as its form fields, one line a message.
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Net;
+using System.Net.Security;
 using System.Net.Sockets;
+using System.Security.Authentication;
+using System.Security.Cryptography.X509Certificates;
 using System.Text;
 
 namespace Gateway
@@ -21,18 +26,20 @@ namespace Gateway
 		static readonly Dictionary<string, KeyValuePair<string, string>> waiting = new Dictionary<string, KeyValuePair<string, string>>();
 		static readonly Random random = new Random();
 		static string sentFile;
+		static X509Certificate2 certificate;
 
 		public static void Main(string[] args)
 		{
 			int port = args.Length > 0 ? int.Parse(args[0]) : 8025;
 			sentFile = Path.GetFullPath(args.Length > 1 ? args[1] : "gateway-sent.txt");
+			certificate = new X509Certificate2(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "gateway.pfx"), "");
 			TcpListener listener = new TcpListener(IPAddress.Loopback, port);
 			listener.Start();
 			Console.WriteLine("gateway on 127.0.0.1:" + port + ", accepted messages in " + sentFile);
 			while (true)
 				using (TcpClient client = listener.AcceptTcpClient())
 					try { Serve(client.GetStream()); }
-					catch (IOException e) { Console.WriteLine(e.Message); }
+					catch (Exception e) when (e is IOException || e is AuthenticationException) { Console.WriteLine(e.Message); }
 		}
 
 		static string ReadLine(Stream stream)
@@ -44,7 +51,7 @@ namespace Gateway
 			return line.ToString();
 		}
 
-		static void Serve(NetworkStream stream)
+		static void Serve(Stream stream)
 		{
 			string[] requestLine = ReadLine(stream).Split(' ');
 			Dictionary<string, string> headers = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
@@ -52,6 +59,16 @@ namespace Gateway
 			{
 				int colon = line.IndexOf(':');
 				if (colon > 0) headers[line.Substring(0, colon).Trim()] = line.Substring(colon + 1).Trim();
+			}
+			if (requestLine[0] == "CONNECT")
+			{
+				Write(stream, "HTTP/1.1 200 Connection established\r\n\r\n");
+				using (SslStream tls = new SslStream(stream))
+				{
+					tls.AuthenticateAsServer(certificate);
+					Serve(tls);
+				}
+				return;
 			}
 			if (headers.ContainsKey("Expect")) Write(stream, "HTTP/1.1 100 Continue\r\n\r\n");
 			byte[] body = new byte[headers.ContainsKey("Content-Length") ? int.Parse(headers["Content-Length"]) : 0];
@@ -63,7 +80,7 @@ namespace Gateway
 			}
 			string cookie;
 			string session = headers.TryGetValue("Cookie", out cookie) && cookie.StartsWith("PHPSESSID=") ? cookie.Substring(10) : NewSession();
-			byte[] answer = Answer(Encoding.UTF8.GetString(body), session);
+			byte[] answer = stream is SslStream ? Answer(Encoding.UTF8.GetString(body), session) : Text("Chyba: brána bere zprávy jen přes https.");
 			Write(stream, "HTTP/1.1 200 OK\r\nContent-Type: application/octet-stream\r\nSet-Cookie: PHPSESSID=" + session +
 				"; path=/\r\nContent-Length: " + answer.Length + "\r\nConnection: close\r\n\r\n");
 			stream.Write(answer, 0, answer.Length);
