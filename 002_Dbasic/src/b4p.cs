@@ -406,12 +406,12 @@ var SwitchVar = __main_combobox2.SelectedIndex.ToString(cul);
 do {
 if(SwitchVar == "0")
 {
-var__main_name = "src=" + __main_textbox5.Text + "&usr=" + __main_textbox7.Text + "&psw=" + __main_textbox8.Text + "&vus=" + __main_textbox13.Text + "&vpw=" + __main_textbox14.Text + "&cfm=" + __main_combobox1.SelectedIndex.ToString(cul) + "&ver=7.00.00&cli=" + __main_label11.Text + "&dst=" + __main_textbox2.Text + "&msg=" + var__main_smstxt + "&typ=0";
+var__main_name = "src=" + System.Uri.EscapeDataString(__main_textbox5.Text) + "&usr=" + System.Uri.EscapeDataString(__main_textbox7.Text) + "&psw=" + System.Uri.EscapeDataString(__main_textbox8.Text) + "&vus=" + System.Uri.EscapeDataString(__main_textbox13.Text) + "&vpw=" + System.Uri.EscapeDataString(__main_textbox14.Text) + "&cfm=" + __main_combobox1.SelectedIndex.ToString(cul) + "&ver=7.00.00&cli=" + System.Uri.EscapeDataString(__main_label11.Text) + "&dst=" + System.Uri.EscapeDataString(__main_textbox2.Text) + "&msg=" + System.Uri.EscapeDataString(var__main_smstxt) + "&typ=0";
 bSwitchFound = true;
 }
 else if(SwitchVar == "1")
 {
-var__main_name = "src=" + __main_textbox5.Text + "&ver=7.00.00&cli=" + __main_label11.Text + "&dst=" + __main_textbox2.Text + "&msg=" + var__main_smstxt + "&typ=3";
+var__main_name = "src=" + System.Uri.EscapeDataString(__main_textbox5.Text) + "&ver=7.00.00&cli=" + System.Uri.EscapeDataString(__main_label11.Text) + "&dst=" + System.Uri.EscapeDataString(__main_textbox2.Text) + "&msg=" + System.Uri.EscapeDataString(var__main_smstxt) + "&typ=3";
 bSwitchFound = true;
 }
 else if(SwitchVar == "2")
@@ -432,7 +432,7 @@ return "";
 }
 else if(SwitchVar == "3")
 {
-var__main_name = "src=" + __main_textbox5.Text + "&usr=" + __main_textbox9.Text + "&psw=" + __main_textbox10.Text + "&vus=" + __main_textbox13.Text + "&vpw=" + __main_textbox14.Text + "&cfm=" + var__main_casodes + "&ver=7.00.00&cli=" + __main_label11.Text + "&dst=" + __main_textbox2.Text + "&msg=" + var__main_smstxt + "&typ=1";
+var__main_name = "src=" + System.Uri.EscapeDataString(__main_textbox5.Text) + "&usr=" + System.Uri.EscapeDataString(__main_textbox9.Text) + "&psw=" + System.Uri.EscapeDataString(__main_textbox10.Text) + "&vus=" + System.Uri.EscapeDataString(__main_textbox13.Text) + "&vpw=" + System.Uri.EscapeDataString(__main_textbox14.Text) + "&cfm=" + System.Uri.EscapeDataString(var__main_casodes) + "&ver=7.00.00&cli=" + System.Uri.EscapeDataString(__main_label11.Text) + "&dst=" + System.Uri.EscapeDataString(__main_textbox2.Text) + "&msg=" + System.Uri.EscapeDataString(var__main_smstxt) + "&typ=1";
 __main_textbox12.Visible = false;
 bSwitchFound = true;
 }
@@ -1662,7 +1662,7 @@ CEnhancedObject.htShemotAzamim[__main_stream] = "__main_stream";
 
 }
 __main_request.AddHeader("Cookie", var__main_session_id);
-var__main_name = "cod=" + __main_textbox1.Text;
+var__main_name = "cod=" + System.Uri.EscapeDataString(__main_textbox1.Text);
 __main_stream.WriteBytes(__main_stream.StringToBytes(var__main_name));
 System.Windows.Forms.Cursor.Current = bool.Parse("false".ToLower(cul))?System.Windows.Forms.Cursors.WaitCursor:System.Windows.Forms.Cursors.Default;
 System.Windows.Forms.Cursor.Current = bool.Parse("true".ToLower(cul))?System.Windows.Forms.Cursors.WaitCursor:System.Windows.Forms.Cursors.Default;

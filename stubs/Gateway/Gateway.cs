@@ -100,14 +100,14 @@ namespace Gateway
 			return id.ToString();
 		}
 
-		// The fields of the program's form, as it writes them: name=value pairs joined by &.
+		// The fields of the program's form, as it writes them: name=value pairs joined by &, each value URL-encoded.
 		static Dictionary<string, string> Fields(string body)
 		{
 			Dictionary<string, string> fields = new Dictionary<string, string>();
 			foreach (string pair in body.Split('&'))
 			{
 				int equals = pair.IndexOf('=');
-				if (equals > 0) fields[pair.Substring(0, equals)] = pair.Substring(equals + 1);
+				if (equals > 0) fields[pair.Substring(0, equals)] = WebUtility.UrlDecode(pair.Substring(equals + 1));
 			}
 			return fields;
 		}

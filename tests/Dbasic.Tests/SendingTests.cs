@@ -53,7 +53,7 @@ namespace Dbasic.Tests
 			{
 				p.Get<TextBox>("__main_textbox5").Text = "603000111";
 				p.Get<TextBox>("__main_textbox7").Text = "jan";
-				p.Get<TextBox>("__main_textbox8").Text = "heslo";
+				p.Get<TextBox>("__main_textbox8").Text = "he&slo+1=";
 				p.Get<TextBox>("__main_textbox9").Text = "sluzba";
 				p.Get<TextBox>("__main_textbox10").Text = "heslo2";
 				p.Get<ComboBox>("__main_combobox2").SelectedIndex = type;
@@ -102,9 +102,9 @@ namespace Dbasic.Tests
 		{
 			using (var p = new Program())
 			{
-				Assert.Contains("přijata", Send(p, 0, "603222333", "Ahoj"));
-				Assert.Equal("src=603000111&usr=jan&psw=heslo&vus=&vpw=&cfm=0&ver=7.00.00&cli=" + p.Do(() => p.Get<Label>("__main_label11").Text) +
-					"&dst=603222333&msg=Ahoj&typ=0", GatewayRun.LastSent());
+				Assert.Contains("přijata", Send(p, 0, "603222333", "Ahoj & 1+1=2"));
+				Assert.Equal("src=603000111&usr=jan&psw=he%26slo%2B1%3D&vus=&vpw=&cfm=0&ver=7.00.00&cli=" + p.Do(() => p.Get<Label>("__main_label11").Text) +
+					"&dst=603222333&msg=Ahoj%20%26%201%2B1%3D2&typ=0", GatewayRun.LastSent());
 				Assert.Equal("1/1", p.Do(() => p.Get<Label>("__main_label31").Text));
 				Assert.Equal("1", Microsoft.Win32.Registry.CurrentUser.OpenSubKey(@"Software\Basic4ppc\Setting").GetValue("counter2"));
 			}
@@ -124,7 +124,7 @@ namespace Dbasic.Tests
 				p.Do(() => { p.Get<TextBox>("__main_textbox1").Text = code; return p.Run("__main_btn7_click"); });
 				Assert.Contains("přijata", p.Do(() => p.Get<TextBox>("__main_textbox4").Text));
 				Assert.Same(p.Get<CEnhancedForm>("__main_form1"), p.App.shownForm);
-				Assert.EndsWith("&dst=603222333&msg=Volna brana&typ=3", GatewayRun.LastSent());
+				Assert.EndsWith("&dst=603222333&msg=Volna%20brana&typ=3", GatewayRun.LastSent());
 			}
 		}
 
