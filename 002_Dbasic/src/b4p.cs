@@ -432,6 +432,7 @@ return "";
 }
 else if(SwitchVar == "3")
 {
+var__main_casodes = Other.SubString(__main_textbox12.Text, 6, 4) + Other.SubString(__main_textbox12.Text, 3, 2) + Other.SubString(__main_textbox12.Text, 0, 2) + Other.SubString(__main_textbox12.Text, 13, 2) + Other.SubString(__main_textbox12.Text, 16, 2) + "00";
 var__main_name = "src=" + System.Uri.EscapeDataString(__main_textbox5.Text) + "&usr=" + System.Uri.EscapeDataString(__main_textbox9.Text) + "&psw=" + System.Uri.EscapeDataString(__main_textbox10.Text) + "&vus=" + System.Uri.EscapeDataString(__main_textbox13.Text) + "&vpw=" + System.Uri.EscapeDataString(__main_textbox14.Text) + "&cfm=" + System.Uri.EscapeDataString(var__main_casodes) + "&ver=7.00.00&cli=" + System.Uri.EscapeDataString(__main_label11.Text) + "&dst=" + System.Uri.EscapeDataString(__main_textbox2.Text) + "&msg=" + System.Uri.EscapeDataString(var__main_smstxt) + "&typ=1";
 __main_textbox12.Visible = false;
 bSwitchFound = true;
