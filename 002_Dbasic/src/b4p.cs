@@ -604,6 +604,7 @@ var__main_x = (columnCounter + 1).ToString(cul);
 row = (rowCounter + 1).ToString(cul);
 }
 __main_drawer.Refresh(0, 0, (int) (((rowBytes == "")?0:double.Parse(rowBytes, cul)) * 8), (int)((rowCount == "")?0:double.Parse(rowCount, cul)));
+__main_response.Close();
 return "";
 }
 else {
