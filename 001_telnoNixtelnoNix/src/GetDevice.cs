@@ -42,18 +42,18 @@ namespace telnoNix.telnoNix
             var VarLen = BitConverter.ToInt32(ab, 12);
             var VarOff = BitConverter.ToInt32(ab, 16);
             gi.Manufacturer = Encoding.Unicode.GetString(ab, VarOff, VarLen);
-            // The text is cut at its first null character.
-            gi.Manufacturer = gi.Manufacturer.Substring(0, gi.Manufacturer.IndexOf('\0'));
+            // The text is cut at its first null character, where it has one (an empty field has none).
+            gi.Manufacturer = gi.Manufacturer.Split('\0')[0];
 
             VarLen = BitConverter.ToInt32(ab, 20);
             VarOff = BitConverter.ToInt32(ab, 24);
             gi.Model = Encoding.Unicode.GetString(ab, VarOff, VarLen);
-            gi.Model = gi.Model.Substring(0, gi.Model.IndexOf('\0'));
+            gi.Model = gi.Model.Split('\0')[0];
 
             VarLen = BitConverter.ToInt32(ab, 28);
             VarOff = BitConverter.ToInt32(ab, 32);
             gi.Revision = Encoding.Unicode.GetString(ab, VarOff, VarLen);
-            gi.Revision = gi.Revision.Substring(0, gi.Revision.IndexOf('\0'));
+            gi.Revision = gi.Revision.Split('\0')[0];
             
             VarLen = BitConverter.ToInt32(ab, 36);
             VarOff = BitConverter.ToInt32(ab, 40);
@@ -63,7 +63,7 @@ namespace telnoNix.telnoNix
             VarLen = BitConverter.ToInt32(ab, 44);
             VarOff = BitConverter.ToInt32(ab, 48);
             gi.SubscriberNumber = Encoding.Unicode.GetString(ab, VarOff, VarLen);
-            gi.SubscriberNumber = gi.SubscriberNumber.Substring(0, gi.SubscriberNumber.IndexOf('\0'));
+            gi.SubscriberNumber = gi.SubscriberNumber.Split('\0')[0];
 
             return gi;
         }

@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Runtime.InteropServices;
 using Xunit;
 
 namespace Dbasic.Tests
@@ -15,6 +16,9 @@ namespace Dbasic.Tests
 				var info = (string[])new telnoNix.telnoNix.GetDevice().info();
 				Assert.Equal(new[] { "Acme", "P1", "2.0", "+420700000001", "490154203237518", null }, info);
 			}
+			// A phone without a SIM answers the subscriber number as a field of no bytes.
+			using (new Phone("PHONE_SUBSCRIBER", ""))
+				Assert.Equal("", ((string[])new telnoNix.telnoNix.GetDevice().info())[3]);
 		}
 
 		[Fact]
@@ -27,10 +31,14 @@ namespace Dbasic.Tests
 			}
 		}
 
-		// Sets the phone's identity for the cellcore stand-in, and restores it afterwards.
+		// Sets the phone's identity for the cellcore stand-in (by libc, as .NET drops an empty variable), and
+		// restores it afterwards.
 		sealed class Phone : IDisposable
 		{
 			readonly string[] names;
+
+			[DllImport("libc")]
+			static extern int setenv(string name, string value, int overwrite);
 
 			public Phone(params string[] pairs)
 			{
@@ -38,7 +46,7 @@ namespace Dbasic.Tests
 				for (int i = 0; i < names.Length; i++)
 				{
 					names[i] = pairs[2 * i];
-					Environment.SetEnvironmentVariable(names[i], pairs[2 * i + 1]);
+					setenv(names[i], pairs[2 * i + 1], 1);
 				}
 			}
 
