@@ -27,11 +27,12 @@ namespace telnoNix.telnoNix
             // The first four bytes tell the call the buffer's total size, here 512.
             BitConverter.GetBytes(512).CopyTo(ab, 0);
 
-            // A nonzero result throws a Win32Exception carrying the last error code, with the code
-            // also shown in hex in the message.
-            if(lineGetGeneralInfo(l.hLine, ab) != 0)
+            // A nonzero result is the TAPI error code: it throws a Win32Exception carrying that code, with the
+            // code also shown in hex in the message.
+            int result = lineGetGeneralInfo(l.hLine, ab);
+            if(result != 0)
             {
-                throw new Win32Exception(Marshal.GetLastWin32Error(), "TAPI Error: " + Marshal.GetLastWin32Error().ToString("X"));
+                throw new Win32Exception(result, "TAPI Error: " + result.ToString("X"));
             }
 
             _GeneralInfo gi = new _GeneralInfo();

@@ -2,7 +2,6 @@
    The values come from the environment: PHONE_MANUFACTURER, PHONE_MODEL, PHONE_REVISION,
    PHONE_IMEI and PHONE_SUBSCRIBER, with the defaults below; an empty value is a field of no bytes, as the
    subscriber number is on a phone without a SIM. */
-#include <errno.h>
 #include <stdint.h>
 #include <stdlib.h>
 #include <string.h>
@@ -34,7 +33,6 @@ int32_t lineGetGeneralInfo(void *hLine, uint8_t *buf)
 	for (i = 0; i < 5; i++) needed += size(values[i]);
 	put32(buf, 4, needed);
 	if (needed > total) {
-		errno = (int)LINEERR_STRUCTURETOOSMALL;
 		return (int32_t)LINEERR_STRUCTURETOOSMALL;
 	}
 	uint32_t off = 52;
