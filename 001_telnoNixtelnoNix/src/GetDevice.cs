@@ -78,15 +78,20 @@ namespace telnoNix.telnoNix
 
             var l = t.CreateLine(0, LINEMEDIAMODE.INTERACTIVEVOICE, LINECALLPRIVILEGE.MONITOR);
 
-            _GeneralInfo gi = GetGeneralInfo(l);
+            try
+            {
+                _GeneralInfo gi = GetGeneralInfo(l);
 
-            // Subscriber number comes before serial number here, and the sixth slot stays null.
-            var d = new string[]{gi.Manufacturer, gi.Model, gi.Revision, gi.SubscriberNumber, gi.SerialNumber, null};
-            
-            l.Dispose();
-            t.Shutdown();
+                // Subscriber number comes before serial number here, and the sixth slot stays null.
+                var d = new string[]{gi.Manufacturer, gi.Model, gi.Revision, gi.SubscriberNumber, gi.SerialNumber, null};
 
-            return d;
+                return d;
+            }
+            finally
+            {
+                l.Dispose();
+                t.Shutdown();
+            }
         }
     }
 }
