@@ -498,9 +498,9 @@ Public Class fgMaskedEdit
         ' handled in the ElseIf branch.
         intInStr = InStr("/_-()" & Chr(8), e.KeyChar, CompareMethod.Text)
         InStartPosition = CType(Ctrl.SelectionStart, Short)
-        ' Nothing is typed when the caret is at the end of the text. Literal characters at the
-        ' caret are stepped over, so with mask "00/00", text "__/__" and the caret at 2, typing
-        ' "5" gives "__/5_" with the caret at 4.
+        ' Nothing is typed when the caret is at the end of the text, or when only literals follow
+        ' it. Literal characters at the caret are stepped over, so with mask "00/00", text "__/__"
+        ' and the caret at 2, typing "5" gives "__/5_" with the caret at 4.
         If intInStr = 0 And InStartPosition <= Ctrl.Text.Length - 1 Then
             'Trennzeichen automatisch überspringen
             While InStr("/-.()", Ctrl.Text.Substring(InStartPosition, 1), CompareMethod.Text) >= 1
@@ -508,7 +508,7 @@ Public Class fgMaskedEdit
                 If InStartPosition = Ctrl.Text.Length Then Exit While
             End While
             ' gültige Zeichen 
-            If IsKeyValid(e.KeyChar, InStartPosition) Then
+            If InStartPosition < Ctrl.Text.Length AndAlso IsKeyValid(e.KeyChar, InStartPosition) Then
                 Ctrl.Text = Ctrl.Text.Remove(InStartPosition, 1)
                 Ctrl.Text = Ctrl.Text.Insert(InStartPosition, CStr(e.KeyChar))
                 Ctrl.SelectionStart = InStartPosition + 1
@@ -626,6 +626,8 @@ Public Class fgMaskedEdit
         Dim intInStr As Short
         ' Prüfe auf ungültige Zeichen
         goIsStringValid = True
+        ' A text longer than the mask, as a paste can make it, is not valid.
+        If Ctrl.Text.Length > MaskedEdit.Length Then Return False
         For i As Short = 0 To Ctrl.Text.Length - 1
             intInStr = InStr("/-.()", MaskedEdit.Substring(i, 1), CompareMethod.Binary)
             If intInStr = 0 Then

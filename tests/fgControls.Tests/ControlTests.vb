@@ -62,6 +62,15 @@ Public Class ControlTests
         box.SelectionStart = 4
         Ui.Type(box, Chr(8))
         Assert.Equal("12/__-a", box.Text)
+        ' A text pasted longer than the mask is not valid.
+        box.Text = "12/34-ab"
+        Assert.Equal("False", fg.Valid)
+        Assert.Equal("", fg.Value)
+        ' A key typed on a mask's closing literal, after its last placeholder, is not written.
+        fg.SetMaske = "(00)"
+        box.SelectionStart = 1
+        Ui.Type(box, "123")
+        Assert.Equal("(12)", box.Text)
     End Sub
 
     <Fact>
