@@ -136,9 +136,14 @@ Public Class fgDirChooser
 	''' An empty path opens the tree at the root. The result is True only if OK was clicked.
 	''' </summary>
 	Public Function ShowDialog(Optional ByVal strPath As String = "") As Boolean
-		If strPath <> "" Then NavigateToDir(strPath)
+		If strPath <> "" Then
+			NavigateToDir(strPath)
+		ElseIf dirCurrent Is Nothing Then
+			treeView1.SelectedNode = treeView1.Nodes(0)
+		End If
 
-		' show dialog
+		' show dialog; closing it by its close box is no OK
+		bDialogReturn = False
 		frmMain.ShowDialog()
 
 		' return user selection

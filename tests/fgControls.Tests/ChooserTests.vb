@@ -11,6 +11,9 @@ Public Class ChooserTests
         Assert.True(chooser.ShowDialog(path & IO.Path.DirectorySeparatorChar))
         Assert.Equal(IO.Path.GetFileName(path), shown)
         Assert.Equal(path, chooser.SelectedDir)
+        ' Shown again and closed by its close box, it says False.
+        Ui.Answer(Sub(f) f.Close())
+        Assert.False(chooser.ShowDialog(path))
     End Sub
 
     <Fact>
@@ -19,6 +22,11 @@ Public Class ChooserTests
         Dim chooser As New fgDirChooser()
         Ui.Answer(Sub(f) Ui.Click(f, "Cancel"))
         Assert.False(chooser.ShowDialog(IO.Path.Combine(path, "Missing")))
+        Assert.Equal(IO.Path.GetPathRoot(path), chooser.SelectedDir)
+        ' Without a path, OK at once chooses the root.
+        chooser = New fgDirChooser()
+        Ui.Answer(Sub(f) Ui.Click(f, "OK"))
+        Assert.True(chooser.ShowDialog())
         Assert.Equal(IO.Path.GetPathRoot(path), chooser.SelectedDir)
     End Sub
 
