@@ -116,8 +116,9 @@ Public Class fgFileChooser
         If strPath <> "" Then
             Call NavigateToDir(strPath)
         End If
+        ' Closing the dialog by its close box is no OK; only the two menu handlers set this result.
+        bDialogReturn = False
         frmMain.ShowDialog()
-        ' Only the two menu handlers set this result.
         Return bDialogReturn
     End Function
 
@@ -379,15 +380,14 @@ Public Class fgFileChooser
             node.Expand()
             If intDepth = 0 Then
                 For Each tn In treeView1.Nodes
-                    If tn.Text.Replace("\", "") = arrFolders(intDepth) Then
+                    If tn.Text.Replace("\", "").ToLower = arrFolders(intDepth).ToLower Then
                         FindDir(tn, CType(intDepth + 1, Short), arrFolders)
                     End If
                 Next
             Else
                 For Each tn In node.Nodes
-                    ' Names are compared with case-sensitive string equality, so the path must use
-                    ' the same case as the folder names listed in the tree.
-                    If tn.Text.Replace("\", "") = arrFolders(intDepth) Then
+                    ' Names are matched case-insensitively, as the device's file system does.
+                    If tn.Text.Replace("\", "").ToLower = arrFolders(intDepth).ToLower Then
                         FindDir(tn, CType(intDepth + 1, Short), arrFolders)
                     End If
                 Next
@@ -612,9 +612,9 @@ Public Class fgFileChooser
 
         ' An index outside the selection returns an empty string.
         If Item >= 0 And Item < siColl.Count Then
-            ' The path is built from the current folder and the Name column. The Name column must
-            ' stay at index 0 with the plain file name.
-            Return dirCurrent.FullName & "\" & Cellget(siColl.Item(Item))
+            ' The path is built from the current folder (without the root's own trailing separator)
+            ' and the Name column. The Name column must stay at index 0 with the plain file name.
+            Return dirCurrent.FullName.TrimEnd(System.IO.Path.DirectorySeparatorChar) & "\" & Cellget(siColl.Item(Item))
         Else
             Return ""
         End If
