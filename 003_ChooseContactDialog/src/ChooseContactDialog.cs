@@ -106,7 +106,8 @@ namespace ChooseContactDialog
 		// native CF wrapper dll.
 		public void Dispose()
 		{
-			// Only drops the reference; the wrapped dialog itself is not disposed here.
+			// Disposes the wrapped dialog and drops the reference.
+			if (dlg != null) dlg.Dispose();
 			dlg = null;
 		}
 	}

@@ -9,7 +9,7 @@ using Microsoft.WindowsMobile.PocketOutlook;
 
 namespace Microsoft.WindowsMobile.Forms
 {
-	public class ChooseContactDialog
+	public class ChooseContactDialog : System.ComponentModel.Component
 	{
 		public bool ChooseContactOnly { get; set; }
 		public bool ChoosePropertyOnly { get; set; }
