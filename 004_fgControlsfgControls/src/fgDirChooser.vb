@@ -81,7 +81,7 @@ Public Class fgDirChooser
 	Private dirCurrent As DirectoryInfo
 	Private bDialogReturn As Boolean
 
-	Private al1 As New ArrayList
+	Private alSubDirs As New ArrayList
 
 	''' <summary>
 	''' A tree node that records whether its subfolders have already been read from disk.
@@ -280,24 +280,24 @@ Public Class fgDirChooser
 			' remove existing child items
 			fromNode.Nodes.Clear()
 
-			' al1 is shared between calls and must be cleared before each listing.
-			al1.Clear()
+			' alSubDirs is shared between calls and must be cleared before each listing.
+			alSubDirs.Clear()
 
 			'Sort Dirs
 			Dim dirs As DirectoryInfo() = dirRoot.GetDirectories
 
 			'Add the subdirs to an array
 			For Each subitem In dirs
-				al1.Add(ValidatePath(subitem.FullName))
+				alSubDirs.Add(ValidatePath(subitem.FullName))
 			Next
 
 
 			'Lists the elements of the array
-			al1.Sort()
+			alSubDirs.Sort()
 			' All entries share one parent, so sorting by full path orders them by folder
 			' name.
-			For i = 0 To al1.Count - 1
-				subitem = New DirectoryInfo(CStr(al1.Item(i)))
+			For i = 0 To alSubDirs.Count - 1
+				subitem = New DirectoryInfo(CStr(alSubDirs.Item(i)))
 
 				item = New _DirNode
 				item.Text = subitem.Name

@@ -9,7 +9,7 @@ Public Class fgFileChooser
     ''' <summary>
     ''' Scratch list reused by ListDirs; it is cleared before each folder is read.
     ''' </summary>
-    Private al1 As New ArrayList
+    Private alSubDirs As New ArrayList
     Private strFilter As String
 
     <DllImport("coredll")> _
@@ -266,15 +266,15 @@ Public Class fgFileChooser
             fromNode.Nodes.Clear()
 
             'sort list
-            al1.Clear()
+            alSubDirs.Clear()
             For Each dirChild In dirCurrent.GetDirectories
-                al1.Add(ValidatePath(dirChild.FullName))
+                alSubDirs.Add(ValidatePath(dirChild.FullName))
             Next
             ' Sorting by full path orders siblings by name, because they all share the same parent
             ' prefix.
-            al1.Sort()
-            For intIndex As Integer = 0 To al1.Count - 1
-                dirChild = New DirectoryInfo(al1(intIndex))
+            alSubDirs.Sort()
+            For intIndex As Integer = 0 To alSubDirs.Count - 1
+                dirChild = New DirectoryInfo(alSubDirs(intIndex))
                 'create a _DirNode for this folder
                 dirNode = New _DirNode
                 dirNode.Text = dirChild.Name
@@ -405,7 +405,7 @@ Public Class fgFileChooser
     ''' TextAlignment 0, 1 and 2 map to left, right and center. Any other value adds no column,
     ''' which shifts the indexes HaederNames relies on.
     ''' </summary>
-    Private Sub AddColumn(ByVal Text As String, Optional ByVal ColumnWidth As Integer = -2, Optional ByVal TextAlignment As Integer = 0, Optional ByVal ClickSort As Boolean = False, Optional ByVal ColType As String = "ntext")
+    Private Sub AddColumn(ByVal Text As String, Optional ByVal ColumnWidth As Integer = DefaultColumnWidth, Optional ByVal TextAlignment As Integer = 0, Optional ByVal ClickSort As Boolean = False, Optional ByVal ColType As String = "ntext")
         If TextAlignment = 0 Then
             lv.Columns.Add(New _ColHeader(Text, ColumnWidth, HorizontalAlignment.Left, ClickSort, ColType))
         ElseIf TextAlignment = 1 Then
