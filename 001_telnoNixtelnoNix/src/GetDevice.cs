@@ -83,9 +83,7 @@ namespace telnoNix.telnoNix
                 _GeneralInfo gi = GetGeneralInfo(l);
 
                 // Subscriber number comes before serial number here, and the sixth slot stays null.
-                var d = new string[]{gi.Manufacturer, gi.Model, gi.Revision, gi.SubscriberNumber, gi.SerialNumber, null};
-
-                return d;
+                return new string[]{gi.Manufacturer, gi.Model, gi.Revision, gi.SubscriberNumber, gi.SerialNumber, null};
             }
             finally
             {

@@ -40,7 +40,7 @@ namespace ChooseContactDialog
 
 		public double DllVersion
 		{
-			get { return (double) 1.1; }
+			get { return 1.1; }
 		}
 
 		public bool HideNew 
